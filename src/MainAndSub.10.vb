@@ -36,7 +36,7 @@ Partial Module MainAndSub
             If istrN = 1 Then s = "M" & gstrNumNM(i)
             If istrN = 2 Then s = "M" & gstrNumGN(i)
             If istrN = 3 Then s = gstrNumNM(i)
-            With frmMain
+            With mdi2020.Instance
                 For ia = 1 To iCls
                     s2 = ""
                     ' istrC acts as a bit mask: 1 adds gstrNumNM, 2 adds gstrNumGN and 4 adds
@@ -121,7 +121,7 @@ Partial Module MainAndSub
             ' The high-school prefix has no "M", and istrN 2 and 3 both use gstrNumGN.
             If istrN = 1 Then s = gstrNumNM(i)
             If istrN = 2 Or istrN = 3 Then s = gstrNumGN(i)
-            With frmMain
+            With mdi2020.Instance
                 For ia = 1 To iCls
                     s2 = ""
                     If istrC = 1 Or istrC = 3 Or istrC = 5 Or istrC = 7 Then

@@ -1,0 +1,14 @@
+Option Strict On
+Option Explicit On
+
+Partial Friend NotInheritable Class Settings
+    Inherits Global.System.Configuration.ApplicationSettingsBase
+
+    Private Shared defaultInstance As Settings = CType(Global.System.Configuration.ApplicationSettingsBase.Synchronized(New Settings()), Settings)
+
+    Public Shared ReadOnly Property [Default]() As Settings
+        Get
+            Return defaultInstance
+        End Get
+    End Property
+End Class

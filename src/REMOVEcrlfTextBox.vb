@@ -1,0 +1,3 @@
+Public Class REMOVEcrlfTextBox
+    Inherits TextBox
+End Class
