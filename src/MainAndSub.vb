@@ -396,6 +396,7 @@ toNamtest:
                 frmKidouSP.Instance.Show(mdi2020.Instance)
             End If
 kasoTo:
+            Application.Run(mdi2020.Instance)
 
         Catch ex As Exception
 
