@@ -1,0 +1,35 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+'テストの下準備: 設定の置き場を空にして、表を初期状態に戻す
+Friend Module TestSupport
+
+    Friend Sub Fresh(Optional ByVal intDay As Integer = 5, Optional ByVal intHour As Integer = 6)
+        Dim reg As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), ".mono", "registry", "CurrentUser", "software", "vb and vba program settings", "solvanext")
+        If Directory.Exists(reg) Then Directory.Delete(reg, True)
+        gintDay = intDay
+        gintHour = intHour
+        subInitTBL()
+        gintDay = intDay
+        gintHour = intHour
+        For Each f As Form In mdi2020.Instance.MdiChildren
+            f.Close()
+        Next
+    End Sub
+
+    '次に開くモーダルの箱を result で閉じ、その題名を返す
+    Friend Function AnswerNext(ByVal result As DialogResult) As List(Of String)
+        Dim titles As New List(Of String)
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+                                   If f.Modal Then
+                                       titles.Add(f.Text)
+                                       f.DialogResult = result
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        Return titles
+    End Function
+
+End Module
