@@ -240,7 +240,7 @@ Partial Module MainAndSub
 
             '-----------------
 
-            GBolPrinter = True
+            Printing.GBolTextFile = True
 
 
             TeianYSize = 0  '戻し

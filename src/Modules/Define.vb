@@ -215,7 +215,6 @@ Module Define
     Public popClass As tblClass
     Public popInClass As tblIN2020
     Public F_Bol_LimitAll As Boolean
-    Public GBolPrinter As Boolean
     Public GSngSysFntHRatio As Single
     Public ClsO(63) As Bitmap
     Public SinG(7) As Bitmap
