@@ -66,7 +66,7 @@ Partial Public Class frmTenall2
         Next n
     End Sub
 
-    Private Sub frmTenall2_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
+    Private Sub frmTenall2_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         sNarabiSET()
         ReDesigner()
         frmTenall2_Paint(Me)

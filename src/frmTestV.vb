@@ -39,7 +39,7 @@ Partial Public Class frmTestV
         Next n
     End Sub
 
-    Private Sub frmTestV_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
+    Private Sub frmTestV_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         frmTestV_Paint(Me)
     End Sub
 
