@@ -1,7 +1,10 @@
-Partial Public Class frmKidouSP
+'もう一つの版の開始ウィンドウ (中身は frmKidou と同じ)
+Public Class frmKidouSP
+    Inherits frmKidou
+
     Private Shared _instance As frmKidouSP
 
-    Public Shared ReadOnly Property Instance() As frmKidouSP
+    Public Shared Shadows ReadOnly Property Instance() As frmKidouSP
         Get
             If _instance Is Nothing OrElse _instance.IsDisposed Then _instance = New frmKidouSP()
             Return _instance
@@ -9,8 +12,8 @@ Partial Public Class frmKidouSP
     End Property
 
     Public Sub New()
-        InitializeComponent()
-        StartPosition = FormStartPosition.CenterParent
+        MyBase.New()
+        Name = "frmKidouSP"
     End Sub
 
 End Class
