@@ -40,12 +40,9 @@ Module Define
         Dim iOPT As NameTable
         Dim intSpecialP As Integer
 
+        '配列だけを用意する (入っている値は残す)
         Public Sub Initialize()
-            strName = "" : strName1 = "" : strName2 = ""
-            intNum = 0 : intRoom = 0 : intLEN = 1 : lngColor = 0
-            strZoku1 = "" : strZoku2 = "" : strZoku3 = "" : strsCHOOL = ""
-            iOPT.Initialize()
-            intSpecialP = 0
+            If iOPT.iNM Is Nothing Then iOPT.Initialize()
         End Sub
 
         Public Function Clones() As tblClass

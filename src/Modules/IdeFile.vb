@@ -268,7 +268,7 @@ Module IdeFile
                     Case "C"
                         Dim c As tblClass
                         c.Initialize()
-                        c.strName = f(1) : c.strName1 = StrConv(f(1), VbStrConv.Narrow) : c.strZoku1 = f(2)
+                        c.strName = f(1) : c.strName1 = StrConv(f(1), VbStrConv.Narrow) : c.strZoku1 = f(2) : c.intLEN = 1
                         subiddOptSet(c.iOPT, f(3), 0)
                         If f(0) = "R" Then
                             gintRoom += 1 : ReDim Preserve Room(gintRoom)
