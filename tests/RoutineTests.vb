@@ -30,8 +30,11 @@ Public Class RoutineTests
     <Fact>
     Public Sub DayAndHourTablesGrowPast14And16()
         Fresh(20, 18)
+        gintMASK.iNM(4, 5) = 3
         InitDayAndHour()
         Assert.Equal({20, 21, 21, 19}, {gintobiNum.GetUpperBound(0), gintobiNum.GetUpperBound(1), gstrDay.Length, gstrHour.Length})
+        '曜日・時限の表は広がっても中身を残す
+        Assert.Equal({3, 20, 18}, {gintMASK.iNM(4, 5), gintMASK.iNM.GetUpperBound(0), gintMASK.iNM.GetUpperBound(1)})
         Fresh(5, 18)
         InitDayAndHour()
         Assert.Equal(19, gintobiNum.GetUpperBound(1))
@@ -41,10 +44,13 @@ Public Class RoutineTests
     Public Sub NamedOptionSetIsSavedReadAndCopied()
         Fresh()
         gstrOptReg = "A" : gintSIKO = 7 : gintOPTMAX = 3 : gintOSIDASIRoom = 0
+        gintMASK.iNM(1, 1) = 1 : gintMASK.iNM(2, 2) = 1 : gintMASK.iNM(4, 5) = 3
         subSetOptReg()
-        gintSIKO = 0 : gintOPTMAX = 0
+        Assert.Equal(3, gintMASK.iNM(4, 5))
+        gintSIKO = 0 : gintOPTMAX = 0 : gintMASK = New NameTable(True)
         subGetOptReg()
         Assert.Equal(New Integer() {7, 3, 0}, {gintSIKO, gintOPTMAX, gintOSIDASIRoom})
+        Assert.Equal({1, 1, 3}, {gintMASK.iNM(1, 1), gintMASK.iNM(2, 2), gintMASK.iNM(4, 5)})
         Assert.Equal("7", GetSetting("solvaNexT", "OPTION", "SIKO"))
         gstrOptReg = "B"
         subGetOptReg()

@@ -11,6 +11,7 @@ Friend Module TestSupport
         If Directory.Exists(reg) Then Directory.Delete(reg, True)
         gintDay = intDay
         gintHour = intHour
+        gintKihon = Nothing : gintMASK = Nothing : TenaWK1 = Nothing : Tenawk2 = Nothing : TenaARI = Nothing
         subInitTBL()
         gintDay = intDay
         gintHour = intHour

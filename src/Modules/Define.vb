@@ -1,4 +1,4 @@
-'データ表と共通の変数
+﻿'データ表と共通の変数
 Module Define
 
     '曜日×時限の表
@@ -9,8 +9,16 @@ Module Define
             If blnInit Then Initialize()
         End Sub
 
+        '今の曜日・時限の上限に合わせて用意する (入っている値は残す)
         Public Sub Initialize()
+            Dim old(,) As Integer = iNM, d As Integer, h As Integer
             ReDim iNM(Math.Max(gintDayMAX, gintDay), Math.Max(gintHourMAX, gintHour))
+            If old Is Nothing Then Exit Sub
+            For d = 0 To Math.Min(UBound(old, 1), UBound(iNM, 1))
+                For h = 0 To Math.Min(UBound(old, 2), UBound(iNM, 2))
+                    iNM(d, h) = old(d, h)
+                Next h
+            Next d
         End Sub
     End Structure
 

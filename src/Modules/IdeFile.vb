@@ -264,7 +264,7 @@ Module IdeFile
                         For i = 1 To gintHour
                             gstrHour(i) = CStr(i)
                         Next i
-                        gintKihon.Initialize()
+                        gintKihon = New NameTable(True)
                     Case "C"
                         Dim c As tblClass
                         c.Initialize()
