@@ -64,6 +64,7 @@ Partial Public Class frmTenall2
                 Next h
             Next d
         Next n
+        Grid1.AutoResizeRowHeadersWidth(DataGridViewRowHeadersWidthSizeMode.AutoSizeToAllHeaders)
     End Sub
 
     Private Sub frmTenall2_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load

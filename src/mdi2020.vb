@@ -38,6 +38,7 @@ Partial Public Class mdi2020
         gstrDESTPATH = strFile
         Text = Strings.Left(Text, InStr(Text, "　")) & gstrDataFileName
         subPutRecentFiles(strFile)
+        RegSort(0)
         gintUpdateFlg = 0
     End Sub
 

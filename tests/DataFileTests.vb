@@ -54,6 +54,7 @@ Public Class DataFileTests
         Assert.Equal("jikanwari_test.idex", gstrDataFileName)
         Assert.Equal(0, gintUpdateFlg)
         Assert.Equal(strFile, GetSetting("solvaNexT", "Recent", "1", ""))
+        Assert.Equal(strFile, mdi2020.Instance.menuFile.DropDownItems(11).Text)
 
         Dim oldJ = JUGYO(1), oldS = Sentaku(1), oldT = Teach(1)
         gintDay = 1 : subInitTBL()
@@ -103,15 +104,16 @@ Public Class DataFileTests
     Public Sub OldIddFileIsReadBySection()
         Dim strFile As String = Path.Combine(Path.GetTempPath(), "old_test.idd")
         Dim opt As String = "1111" & New String("0"c, 4) & "K1S1" & New String("0"c, 84)
-        File.WriteAllLines(strFile, {"[H]", "5,6", "[C]", "C,１年１組,１年," & opt, "R,理科室,," & opt, "[L]", "国語", "[T]", "山田,1",
+        File.WriteAllLines(strFile, {"[H]", "5,6", "[C]", "C,１年１組,１年," & opt, "R,理科室,," & opt, "C,１年２組,１年," & New String("0"c, 96), "[L]", "国語", "[T]", "山田,1",
                                      "[J]", "1,1,1,1,2," & New String("0"c, 9) & "S" & New String("0"c, 86), "[S]", "選択,1,1:1:1:1,1:1:1:1"})
         Fresh(3, 3)
         Assert.Equal(0, subGetiddFILE(strFile, "HCLTSJ"))
         Assert.Equal(6, gintHour)
         Assert.Equal("月", gstrDay(1))
-        Assert.Equal(1, gintClass)
+        Assert.Equal(2, gintClass)
         Assert.Equal(1, gintRoom)
-        Assert.Equal(90, Class_Renamed(1).iOPT.iNM(2, 1))
+        'クラスと教室はそれぞれの条件を持つ
+        Assert.Equal({90, 90, 0}, {Class_Renamed(1).iOPT.iNM(2, 1), Room(1).iOPT.iNM(2, 1), Class_Renamed(2).iOPT.iNM(2, 1)})
         Assert.Equal(1, Class_Renamed(1).iOPT.iNM(2, 3))
         Assert.Equal(1, Teach(1).intRoom)
         Assert.Equal(2, JUGYO(1).numMAX)
@@ -143,6 +145,8 @@ Public Class DataFileTests
         Assert.DoesNotContain("frmTestV", names)
         Assert.Contains("未配置　　　　1", frmAutoReport.Instance.Label1.Text)
         Assert.Equal("国語", frmTenall2.Instance.Grid1.Rows(0).Cells(2).Value)
+        '行の見出しはクラス名が収まる幅
+        Assert.True(frmTenall2.Instance.Grid1.RowHeadersWidth > TextRenderer.MeasureText("２年１組", frmTenall2.Instance.Grid1.Font).Width)
         Assert.Equal(2, gintModeFLG)
 
         For Each f As Form In mdi2020.Instance.MdiChildren

@@ -147,4 +147,23 @@ Public Class MainWindowTests
         RegSort(0)
     End Sub
 
+    <Fact>
+    Public Sub OpeningARecentFileReordersTheMenuToo()
+        FreshMenu()
+        Dim opened As String = Path.Combine(Path.GetTempPath(), "recent_test.idd")
+        Dim gone As String = Path.Combine(Path.GetTempPath(), "gone_" & Guid.NewGuid.ToString & ".idd")
+        File.WriteAllLines(opened, {"[H]", "5,6"})
+        subPutRecentFiles(opened)
+        subPutRecentFiles(gone)
+        RegSort(0)
+        M.menuFile.DropDownItems(12).PerformClick()
+        Assert.Equal({opened, gone}, Recent())
+        '並べ替えのあとで無いファイルを押すと、それだけが外れる
+        M.menuFile.DropDownItems(12).PerformClick()
+        Assert.Equal({opened}, Recent())
+        Assert.Equal(opened, GetSetting("solvaNexT", "Recent", "1"))
+        Fresh()
+        RegSort(0)
+    End Sub
+
 End Class

@@ -266,7 +266,7 @@ Module IdeFile
                         Next i
                         gintKihon = New NameTable(True)
                     Case "C"
-                        Dim c As tblClass
+                        Dim c As New tblClass
                         c.Initialize()
                         c.strName = f(1) : c.strName1 = StrConv(f(1), VbStrConv.Narrow) : c.strZoku1 = f(2) : c.intLEN = 1
                         subiddOptSet(c.iOPT, f(3), 0)
@@ -351,6 +351,7 @@ Module IdeFile
             Exit Function
         End If
         subPutRecentFiles(strPath)
+        RegSort(0)
         SetREPandTena()
     End Function
 
