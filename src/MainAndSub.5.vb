@@ -63,7 +63,8 @@ Partial Module MainAndSub
 	Public Function subUNLoadAll() As Integer
 		'Form をすべて unload する
 		ForceCloseAll = True
-		' Children are disabled first so they take no input while the closing runs.
+		' Children are disabled first so they take no input while the closing runs; each is enabled
+		' again just before it is closed, as a disabled form ignores Close.
 		Array.ForEach(Of Form)(mdi2020.Instance.MdiChildren, Sub(Aform) Aform.Enabled = False)
 		Dim cnt As Integer
 ' Closing a form changes Application.OpenForms during the For Each, so the scan starts again after
@@ -73,6 +74,7 @@ Please_Again:
 			If mdi2020.Instance Is Aform Then
 			Else
 				If Aform.Visible = True Then
+					Aform.Enabled = True
 					Aform.Close()
 					Application.DoEvents()
 					GoTo Please_Again

@@ -7,7 +7,6 @@ Public Class frmSentakuBase
 
     Public Sub New()
         Controls.Add(Frame4)
-        MdiParent = mdi2020.Instance
     End Sub
 
     Private Sub frmSentakuBase_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load

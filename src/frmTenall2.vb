@@ -16,7 +16,7 @@ Partial Public Class frmTenall2
     Protected intNarabi() As Integer    '表に出すクラスの順
 
     '行の順: クラス番号の順
-    Public Sub sNarabiSET()
+    Public Overridable Sub sNarabiSET()
         Dim c As Integer
         ReDim intNarabi(gintClass - 1)
         For c = 1 To gintClass

@@ -71,11 +71,15 @@ Public Class ViewTests
         Assert.Equal({"frmTeachJA"}, mdi2020.Instance.MdiChildren.Select(Function(f) f.Name).ToArray)
         subUNLoadWithoutME(Nothing)
         Assert.Empty(mdi2020.Instance.MdiChildren)
+        'すべて閉じる
+        frmClassA.Instance.Show() : frmClassJA.Instance.Show() : frmTeachJA.Instance.Show() : frmTenall2.Instance.Show()
+        Assert.Equal(0, subUNLoadAll())
+        Assert.Empty(mdi2020.Instance.MdiChildren)
     End Sub
 
     <Fact>
     Public Sub TenaoshiWindowIsFoundByIndexAndTable()
-        Fresh()
+        Build()
         Dim a As New TENAOSI.TenaTBL With {.intNum = 1, .intKnum = 1, .intHOPT = 10}
         Dim b As New TENAOSI.TenaTBL With {.intNum = 2, .intKnum = 1, .intHOPT = 10}
         Dim f As New frmTenav3() With {.Tenav3tblVI = {a, b}, .IndexOfShitei = 2}
@@ -89,6 +93,18 @@ Public Class ViewTests
         Dim g As New frmTenav3() With {.Tenav3tblVI = {a}}
         g.Show()
         Assert.Equal(2, Find_frmTenav3(0, {a}))
+    End Sub
+
+    <Fact>
+    Public Sub TenaoshiWindowShowsTheClassesOfItsTable()
+        Build()
+        Dim f As New frmTenav3() With {.Tenav3tblVI = {New TENAOSI.TenaTBL With {.intNum = 2, .intHOPT = 10}, New TENAOSI.TenaTBL With {.intNum = 1, .intHOPT = 10}}}
+        Dim g As New frmTenav3() With {.Tenav3tblVI = {New TENAOSI.TenaTBL With {.intNum = 1, .intHOPT = 30}}}
+        f.Show() : g.Show()
+        sfrmPaintALL()
+        Dim rows = Function(v As frmTenav3) v.Grid1.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.HeaderCell.Value)).ToArray
+        Assert.Equal({"1A", "3A"}, rows(f))
+        Assert.Equal({"1A", "2A"}, rows(g))
     End Sub
 
     <Fact>
@@ -122,12 +138,18 @@ Public Class ViewTests
     Public Sub ElectiveSelectionListsEveryElective()
         Build()
         gintSJyugyo = 2 : ReDim Preserve Sentaku(3) : Sentaku(2).Initialize() : Sentaku(2).strName = "選択２"
-        frmSenCheck.Instance.Show()
-        Assert.Same(mdi2020.Instance, frmSenCheck.Instance.MdiParent)
+        mdi2020.Instance.Bounds = New System.Drawing.Rectangle(200, 150, 800, 600)
+        frmSenCheck.Instance.Show(mdi2020.Instance)
+        '主窓の外 (0,0) からは主窓の中央に出る
+        Dim main As System.Drawing.Rectangle = mdi2020.Instance.DesktopBounds, own As System.Drawing.Rectangle = frmSenCheck.Instance.DesktopBounds
+        Assert.Null(frmSenCheck.Instance.MdiParent)
+        Assert.InRange(own.X + own.Width \ 2 - (main.X + main.Width \ 2), -2, 2)
+        Assert.InRange(own.Y + own.Height \ 2 - (main.Y + main.Height \ 2), -2, 2)
         Dim frame As GroupBox = frmSenCheck.Instance.Controls.OfType(Of GroupBox).Single
         Dim boxes = frame.Controls.OfType(Of CheckBox).ToArray
         Assert.Equal({"選択", "選択２"}, boxes.Select(Function(c) c.Text).ToArray)
         Assert.Equal({1, 2}, boxes.Select(Function(c) CInt(c.Tag)).ToArray)
+        frmSenCheck.Instance.Close()
     End Sub
 
 End Class
