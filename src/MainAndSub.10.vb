@@ -11,9 +11,9 @@ Partial Module MainAndSub
         ' left with only some fields set.
         On Error Resume Next
 
-        ' ReDim without Preserve discards the existing InClass2020 contents. Entries below the new
-        ' classes come back as default values once the loop grows the array.
-        ReDim InClass2020(1) : InitTbINand2(InClass2020)
+        ' The class grids are reset only when no classes exist yet, so the grids of existing
+        ' classes are kept and the loop grows the array after them.
+        If gintClass = 0 Then ReDim InClass2020(1) : InitTbINand2(InClass2020)
         If replaceRoom = True Then
             ' Rooms are reset only when none exist yet. Otherwise new rooms are appended after
             ' gintRoom.
@@ -71,8 +71,8 @@ Partial Module MainAndSub
                     ' leaves out strH.
                     Class_Renamed(gintClass).strName1 = StrConv(Class_Renamed(gintClass).strName, VbStrConv.Narrow, 0)
                     Class_Renamed(gintClass).strName2 = StrConv(s & s2, VbStrConv.Narrow, 0)
-                    ' The class points at the room with its own class number. That is the room
-                    ' created beside it only when gintRoom equalled gintClass before the call.
+                    ' The class points at the room with its own class number, or at the room
+                    ' created beside it below.
                     Class_Renamed(gintClass).intRoom = gintClass
                     Class_Renamed(gintClass).intLEN = 1
                     ' Junior-high grades use gstrNEN(7) to gstrNEN(9). The high-school loop below
@@ -104,6 +104,7 @@ Partial Module MainAndSub
                         Room(gintRoom).strName1 = StrConv(Room(gintRoom).strName, VbStrConv.Narrow, 0)
                         Room(gintRoom).strName2 = StrConv(s & s2, VbStrConv.Narrow, 0)
                         Room(gintRoom).intRoom = gintRoom
+                        Class_Renamed(gintClass).intRoom = gintRoom
                         Room(gintRoom).intLEN = 1
                         Room(gintRoom).strZoku1 = gstrNEN(6 + i)
                         Room(gintRoom).strZoku2 = ""
@@ -178,6 +179,7 @@ Partial Module MainAndSub
                         Room(gintRoom).strName1 = StrConv(Room(gintRoom).strName, VbStrConv.Narrow, 0)
                         Room(gintRoom).strName2 = StrConv(s & s2, VbStrConv.Narrow, 0)
                         Room(gintRoom).intRoom = gintRoom
+                        Class_Renamed(gintClass).intRoom = gintRoom
                         Room(gintRoom).intLEN = 1
                         Room(gintRoom).strZoku1 = gstrNEN(9 + i)
                         Room(gintRoom).strZoku2 = ""

@@ -438,8 +438,8 @@ Partial Module MainAndSub
 
                 Class_Renamed(gintClass).strName1 = StrConv(Class_Renamed(gintClass).strName, VbStrConv.Narrow)
                 Class_Renamed(gintClass).strName2 = StrConv(strN & strC, VbStrConv.Narrow)
-                ' The class points to the room with the same number. This pairing holds only when
-                ' rooms are generated here and both counters started equal.
+                ' The class points to the room with the same number, or to the room generated
+                ' beside it below.
                 Class_Renamed(gintClass).intRoom = gintClass
                 Class_Renamed(gintClass).intLEN = 1
                 ' Grades above GintNEN_MAX all receive gstrNEN(16) as their grade attribute.
@@ -471,6 +471,7 @@ Partial Module MainAndSub
                     Room(gintRoom).strName1 = StrConv(Room(gintRoom).strName, VbStrConv.Narrow)
                     Room(gintRoom).strName2 = StrConv(strN & strC, VbStrConv.Narrow)
                     Room(gintRoom).intRoom = gintRoom
+                    Class_Renamed(gintClass).intRoom = gintRoom
                     Room(gintRoom).intLEN = 1
                     If i <= GintNEN_MAX Then
                         Room(gintRoom).strZoku1 = gstrNEN(i)

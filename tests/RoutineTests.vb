@@ -143,12 +143,19 @@ Public Class RoutineTests
         Assert.Equal({4, 4}, {gintClass, gintRoom})
         Assert.Equal({"１年Ａ", "１年Ｂ", "２年Ａ", "２年Ｂ"}, Class_Renamed.Skip(1).Select(Function(c) c.strName).ToArray)
         Assert.Equal({"２年Ｂ", "2B", "２年"}, {Room(4).strName, Room(4).strName2, Room(4).strZoku1})
-        '後から足すと、前のクラスは残る
+        '後から足すと、前のクラスとそのコマ表は残る
+        InClass2020(1).DDHH(1)(1).IntNumZero = 1
         subMakeClassRoomTK(0, 1, "-", 2, 3, True, False)
         Assert.Equal({10, 4}, {gintClass, gintRoom})
         Assert.Equal("１年Ａ", Class_Renamed(1).strName)
+        Assert.Equal(1, InClass2020(1).DDHH(1)(1).IntNumZero)
         Assert.Equal({"M一-1一", "中１年"}, {Class_Renamed(5).strName, Class_Renamed(5).strZoku1})
         Assert.Equal({"三-1一", "高３年"}, {Class_Renamed(10).strName, Class_Renamed(10).strZoku1})
+        '教室も作るときは、クラスと教室の数が違っても、一緒に作った教室を指す
+        subMakeClassRoomTK(0, 1, "-", 2, 3, True)
+        Assert.Equal({16, 10, 5, 10}, {gintClass, gintRoom, Class_Renamed(11).intRoom, Class_Renamed(16).intRoom})
+        subMakeClassRoom(1, 1, "年", 1, 4, False)
+        Assert.Equal(11, Class_Renamed(17).intRoom)
     End Sub
 
     Private Function P(ByVal i As Integer) As Integer
