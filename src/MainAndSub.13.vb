@@ -105,6 +105,7 @@ Partial Module MainAndSub
 
 
         If gintTeach <= 0 Then
+            comb1.Enabled = BS
             Exit Sub
         End If
         'コンボに登録
@@ -166,6 +167,7 @@ Partial Module MainAndSub
 
 
         If gintLesson <= 0 Then
+            comb1.Enabled = BS
             Exit Sub
         End If
         'コンボに登録
@@ -376,6 +378,7 @@ Partial Module MainAndSub
         isaved = 0
 
         If gintTeach <= 0 Then
+            comb3.Enabled = BS
             Exit Sub
         End If
         'コンボに登録

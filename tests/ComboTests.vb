@@ -31,6 +31,12 @@ Public Class ComboTests
         Assert.Equal("校務の登録がありませんでした", tip.Text)
         sComb1LSNSet(cb, "")
         Assert.Equal({"", "", "理"}, Items(cb.Items))
+        '記録がなくても、使える状態に戻す
+        gintTeach = 0 : gintLesson = 0
+        sComb1Set(cb, "") : Assert.True(cb.Enabled)
+        sComb3Set(cb, "") : Assert.True(cb.Enabled)
+        sComb1LSNSet(cb, "") : Assert.True(cb.Enabled)
+        Assert.Equal({""}, Items(cb.Items))
     End Sub
 
     <Fact>
