@@ -363,12 +363,13 @@ Partial Module MainAndSub
                     mdi2020.Instance.CmnDialogOpen.CheckPathExists = True   '存在しないパスが指定された場合、警告を表示
 
                     mdi2020.Instance.CmnDialogOpen.ShowReadOnly = False     '読み取り専用は外した物にしたい
-                    ' Unlike the open cases above, the ShowDialog result is not tested here and
-                    ' the dialog gets no owner. The return is read from FileName either way. When
-                    ' the user cancels, FileName still holds strFilename.
-                    mdi2020.Instance.CmnDialogOpen.ShowDialog()
-                    mdi2020.Instance.CmnDialogSave.FileName = mdi2020.Instance.CmnDialogOpen.FileName
-                    fstrGetPathName = mdi2020.Instance.CmnDialogOpen.FileName
+                    ' Unlike the open cases above, the dialog gets no owner. A cancel returns "".
+                    If (mdi2020.Instance.CmnDialogOpen.ShowDialog() <> System.Windows.Forms.DialogResult.Cancel) Then
+                        mdi2020.Instance.CmnDialogSave.FileName = mdi2020.Instance.CmnDialogOpen.FileName
+                        fstrGetPathName = mdi2020.Instance.CmnDialogOpen.FileName
+                    Else
+                        fstrGetPathName = ""
+                    End If
 
                 Case 14 '時間割ファイルの連結
                     mdi2020.Instance.CmnDialogOpen.Title = "連結する時間割データファイル名を指定（入力）"
@@ -386,9 +387,12 @@ Partial Module MainAndSub
                     mdi2020.Instance.CmnDialogOpen.ShowReadOnly = False     '読み取り専用は外した物にしたい
                     ' This works the same as code 13. No DefaultExt is set, so the shared dialog
                     ' keeps the one from the previous call.
-                    mdi2020.Instance.CmnDialogOpen.ShowDialog()
-                    mdi2020.Instance.CmnDialogSave.FileName = mdi2020.Instance.CmnDialogOpen.FileName
-                    fstrGetPathName = mdi2020.Instance.CmnDialogOpen.FileName
+                    If (mdi2020.Instance.CmnDialogOpen.ShowDialog() <> System.Windows.Forms.DialogResult.Cancel) Then
+                        mdi2020.Instance.CmnDialogSave.FileName = mdi2020.Instance.CmnDialogOpen.FileName
+                        fstrGetPathName = mdi2020.Instance.CmnDialogOpen.FileName
+                    Else
+                        fstrGetPathName = ""
+                    End If
 
                 Case -2
 
@@ -604,12 +608,14 @@ Partial Module MainAndSub
                     mdi2020.Instance.CmnDialogOpen.CheckPathExists = True   '存在しないパスが指定された場合、警告を表示
                     mdi2020.Instance.CmnDialogSave.OverwritePrompt = True   '上書き確認をする
                     ' 対話ボックスを表示する
-                    mdi2020.Instance.CmnDialogSave.ShowDialog()
                     ' FileName is not set in this case, so the Save dialog starts with the name
-                    ' left by the previous call, and strFilename only chooses the filter. The
-                    ' ShowDialog result is not tested, and the name is returned whether or not the
-                    ' user confirmed.
-                    fstrGetPathName = mdi2020.Instance.CmnDialogSave.FileName
+                    ' left by the previous call, and strFilename only chooses the filter. A cancel
+                    ' returns "".
+                    If (mdi2020.Instance.CmnDialogSave.ShowDialog() <> System.Windows.Forms.DialogResult.Cancel) Then
+                        fstrGetPathName = mdi2020.Instance.CmnDialogSave.FileName
+                    Else
+                        fstrGetPathName = ""
+                    End If
 
                 Case -16
                     'Web用時間割書式の保存

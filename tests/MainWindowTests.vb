@@ -69,6 +69,8 @@ Public Class MainWindowTests
         Assert.Equal("時間割データ (*.idex)|*.idex", M.CmnDialogOpen.Filter)
         fstrGetPathName(3, name)
         Assert.EndsWith("|以前の時間割データ (*.idd)|*.idd", M.CmnDialogOpen.Filter)
+        '結合・連結・分割保存も、取り消せば "" を返す
+        Assert.Equal({"", "", ""}, {fstrGetPathName(13, name), fstrGetPathName(14, name), fstrGetPathName(-12, name)})
         Printing.GBolTextFile = False
     End Sub
 
