@@ -264,24 +264,25 @@ Partial Module MainAndSub
     Public Sub ERASE_BY_CRLT(CReplace As Boolean, RReplace As Boolean, LReplace As Boolean, TReplace As Boolean)
         Dim Factor As ClassRoomSlot
         ' Each Factor field is 1 when its flag is False and 0 when it is True: Not False is True,
-        ' CInt(True) is -1 and Abs gives 1, while CInt(False) is 0.
+        ' CInt(True) is -1 and Abs gives 1, while CInt(False) is 0. Multiplying by it keeps a
+        ' field whose flag is False and clears one whose flag is True.
         Factor.intC = Math.Abs(CInt(Not CReplace))
         Factor.intR = Math.Abs(CInt(Not RReplace))
         Factor.intL = Math.Abs(CInt(Not LReplace))
         Factor.intT = Math.Abs(CInt(Not TReplace))
 
-        ' Every selective lesson, lesson and unplaced entry has its first slot overwritten with
-        ' the same Factor, whatever it held before.
+        ' Every selective lesson, lesson and unplaced entry has the fields of its first slot
+        ' multiplied by the same Factor.
         Sentaku = Array.ConvertAll(Of TblAllJYUGYO, TblAllJYUGYO)(Sentaku, Function(d As TblAllJYUGYO)
-                                                                                d.CRLT(0) = Factor
+                                                                                d.CRLT(0).intC *= Factor.intC : d.CRLT(0).intR *= Factor.intR : d.CRLT(0).intL *= Factor.intL : d.CRLT(0).intT *= Factor.intT
                                                                                 Return d
                                                                             End Function)
         JUGYO = Array.ConvertAll(Of TblAllJYUGYO, TblAllJYUGYO)(JUGYO, Function(d As TblAllJYUGYO)
-                                                                          d.CRLT(0) = Factor
+                                                                          d.CRLT(0).intC *= Factor.intC : d.CRLT(0).intR *= Factor.intR : d.CRLT(0).intL *= Factor.intL : d.CRLT(0).intT *= Factor.intT
                                                                           Return d
                                                                       End Function)
         NOKORI = Array.ConvertAll(Of tblNOKORI, tblNOKORI)(NOKORI, Function(d As tblNOKORI)
-                                                                      d.CRLT = Factor
+                                                                      d.CRLT.intC *= Factor.intC : d.CRLT.intR *= Factor.intR : d.CRLT.intL *= Factor.intL : d.CRLT.intT *= Factor.intT
                                                                       Return d
                                                                   End Function)
 

@@ -254,8 +254,10 @@ Public Class RoutineTests
         Sentaku(1).numMAX = 1 : Sentaku(1).intHnum(1) = 3 : Sentaku(2).numMAX = 1 : Sentaku(2).intDnum(1) = 4
         sCountKOMA()
         Assert.Equal({4, 1}, {gintKOMA, gintNOKORI})
+        JUGYO(1).CRLT(0).intR = 5 : Sentaku(1).CRLT(0) = Sentaku(1).CRLT(1) : NOKORI(1).CRLT = Sentaku(1).CRLT(1)
         ERASE_BY_CRLT(True, False, True, False)
-        Assert.Equal({0, 1, 0, 1}, {JUGYO(1).CRLT(0).intC, Sentaku(1).CRLT(0).intR, NOKORI(1).CRLT.intL, JUGYO(0).CRLT(0).intT})
+        Dim J1 = JUGYO(1).CRLT(0)
+        Assert.Equal({0, 5, 0, 1, 0, 5, 0, 4}, {J1.intC, J1.intR, J1.intL, J1.intT, Sentaku(1).CRLT(0).intC, Sentaku(1).CRLT(0).intR, NOKORI(1).CRLT.intL, NOKORI(1).CRLT.intT})
         Assert.Equal({0, 0, 4}, {JUGYO(1).intDnum(1), Sentaku(1).intHnum(1), Sentaku(2).intDnum(1)})
         sJSoutAllZ()
         Assert.Equal({0, 0, 0, 4, 0}, {gintKOMA, JUGYO(1).numMAX, JUGYO(1).intNKJH(1).intHOPT, Sentaku(2).intDnum(1), Sentaku(2).numMAX})
