@@ -169,9 +169,10 @@ Partial Module MainAndSub
         For i = 1 To gintSJyugyo
             myJyugyo = newSentaku.IndexOf(Sentaku(i))
 
-            ' A result of -2 leaves the entry alone. -1 reinitialises it. 0 records undo and drops
-            ' it. A positive value only records undo.
-            Select Case newSentaku(myJyugyo).RemoveCRLT(CRLT)
+            ' The rows are first removed from a copy. A result of -2 leaves the entry alone. -1
+            ' reinitialises it. 0 records undo and drops it. A positive value records undo before
+            ' the rows are removed from the entry itself.
+            Select Case tJYUGYOClones(newSentaku(myJyugyo)).RemoveCRLT(CRLT)
                 Case -2 ' doing nothing
                 Case -1
                     Sentaku(i).Initialize()
@@ -181,6 +182,7 @@ Partial Module MainAndSub
                     gintSJyugyo = gintSJyugyo - 1
                 Case Is > 0
                     ItteModosi.sItteS(i)
+                    newSentaku(myJyugyo).RemoveCRLT(CRLT)
             End Select
         Next
         Sentaku = newSentaku.ToArray

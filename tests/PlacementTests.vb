@@ -176,6 +176,7 @@ Public Class PlacementTests
         Assert.Equal(1, ItteJ(0).intNum)
         SentakuEditAt(Crlt(2, 0, 0, 0))
         Assert.Equal(1, gintSJyugyo)
+        Assert.Equal(2, CType(ItteS(1).objData, TblAllJYUGYO).CRLT(2).intC)
         Assert.Equal(1, Sentaku(1).intCRLTMAX)
         Assert.Equal(3, Sentaku(1).CRLT(1).intT)
         Assert.Equal(0, InClass2020(2).DDHH(3)(1).IntNumZero)
@@ -184,6 +185,8 @@ Public Class PlacementTests
         Assert.Equal(0, gintSJyugyo)
         Assert.Equal(0, InClass2020(1).DDHH(3)(1).IntNumZero)
         Assert.Equal(2, ItteS(0).intNum)
+        '一手戻しの写しは行を外す前のもの
+        Assert.Equal(3, CType(ItteS(2).objData, TblAllJYUGYO).CRLT(1).intT)
     End Sub
 
     <Fact>
