@@ -346,9 +346,9 @@ Partial Module MainAndSub
         ' to 3, TranTBL(3) = 1, TranTBL(1) = 2 and TranTBL(7) = 3. Old numbers that are no longer
         ' used map to 0.
         For i = 1 To gintClass
-            ' The table grows when an old number is larger than gintClass + 1, so the index below
-            ' stays in range.
-            If Class_Renamed(i).intNum > gintClass + 1 Then
+            ' The table grows when an old number is larger than its top index, so the index below
+            ' stays in range and no earlier mapping is lost.
+            If Class_Renamed(i).intNum > UBound(TranTBL) Then
                 ReDim Preserve TranTBL(Class_Renamed(i).intNum + 1)
             End If
             TranTBL(Class_Renamed(i).intNum) = i
@@ -442,7 +442,7 @@ Partial Module MainAndSub
         ' numbers.
         ReDim TranTBL(gintRoom + 1)
         For i = 1 To gintRoom
-            If Room(i).intNum > gintRoom + 1 Then
+            If Room(i).intNum > UBound(TranTBL) Then
                 ReDim Preserve TranTBL(Room(i).intNum + 1)
             End If
             TranTBL(Room(i).intNum) = i
@@ -525,7 +525,7 @@ Partial Module MainAndSub
         ' runs.
         ReDim TranTBL(gintTeach + 1)
         For i = 1 To gintTeach
-            If Teach(i).intNum > gintTeach + 1 Then
+            If Teach(i).intNum > UBound(TranTBL) Then
                 ReDim Preserve TranTBL(Teach(i).intNum + 1)
             End If
             TranTBL(Teach(i).intNum) = i

@@ -50,10 +50,9 @@ Partial Module MainAndSub
                             ' intHOPT above 29 are remapped by RenumberSelectedSubjects, and
                             ' intHOPT equal to 29 is left alone by both.
                             If InClass2020(i).DDHH(m)(j).IntNKJH_AR(k).intHOPT < 29 Then
-                                ' A number at or below gintJyugyo is always inside TranTBL. A
-                                ' larger number is set to 0 even if the table would reach it, and
-                                ' is then removed by the packing.
-                                If InClass2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum <= gintJyugyo Then
+                                ' A number inside TranTBL is mapped. A larger number is set to 0
+                                ' and is then removed by the packing.
+                                If InClass2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum <= UBound(TranTBL) Then
                                     InClass2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = CInt(TranTBL(InClass2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum))
                                 Else
                                     InClass2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = 0
@@ -86,7 +85,7 @@ Partial Module MainAndSub
                         intMAX = InRoom2020(i).DDHH(m)(j).IntNumZero
                         For k = 1 To intMAX
                             If InRoom2020(i).DDHH(m)(j).IntNKJH_AR(k).intHOPT < 29 Then
-                                If InRoom2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum <= gintJyugyo Then
+                                If InRoom2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum <= UBound(TranTBL) Then
                                     InRoom2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = CInt(TranTBL(InRoom2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum))
                                 Else
                                     InRoom2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = 0
@@ -114,7 +113,7 @@ Partial Module MainAndSub
                         intMAX = InLesson2020(i).DDHH(m)(j).IntNumZero
                         For k = 1 To intMAX
                             If InLesson2020(i).DDHH(m)(j).IntNKJH_AR(k).intHOPT < 29 Then
-                                If InLesson2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum <= gintJyugyo Then
+                                If InLesson2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum <= UBound(TranTBL) Then
                                     InLesson2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = CInt(TranTBL(InLesson2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum))
                                 Else
                                     InLesson2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = 0
@@ -142,7 +141,7 @@ Partial Module MainAndSub
                         intMAX = InTeach2020(i).DDHH(m)(j).IntNumZero
                         For k = 1 To intMAX
                             If InTeach2020(i).DDHH(m)(j).IntNKJH_AR(k).intHOPT < 29 Then
-                                If InTeach2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum <= gintJyugyo Then
+                                If InTeach2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum <= UBound(TranTBL) Then
                                     InTeach2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = CInt(TranTBL(InTeach2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum))
                                 Else
                                     InTeach2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = 0
@@ -190,7 +189,7 @@ Partial Module MainAndSub
         End If
         ReDim TranTBL(BintSjyugyo + 1)
         For i = 1 To BintSjyugyo
-            If Sentaku(i).intNum > gintSJyugyo + 1 Then
+            If Sentaku(i).intNum > UBound(TranTBL) Then
                 ReDim Preserve TranTBL(Sentaku(i).intNum + 1)
             End If
             TranTBL(Sentaku(i).intNum) = i
@@ -332,7 +331,7 @@ Partial Module MainAndSub
         End If
         ReDim TranTBL(gintLesson + 1)
         For i = 1 To gintLesson
-            If Lesson(i).intNum > gintLesson + 1 Then
+            If Lesson(i).intNum > UBound(TranTBL) Then
                 ReDim Preserve TranTBL(Lesson(i).intNum + 1)
             End If
             TranTBL(Lesson(i).intNum) = i

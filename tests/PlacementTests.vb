@@ -145,6 +145,28 @@ Public Class PlacementTests
     End Sub
 
     <Fact>
+    Public Sub RenumberKeepsEveryOldNumberWhenALargerOneComesFirst()
+        Build()
+        sJSSETALL(True)
+        gintOPTKamMAX = 0 : gintOPTAfterCLMAX = 0 : gintOPTAfterTEMAX = 0 : wkAfterCLTEs = Nothing
+        Class_Renamed(1).intNum = 9 : Class_Renamed(2).intNum = 7 : JUGYO(2).CRLT(0).intC = 9
+        ReNumClass()
+        Room(1).intNum = 9 : Room(2).intNum = 7 : JUGYO(2).CRLT(0).intR = 9
+        ReNumRoom()
+        Lesson(1).intNum = 9 : Lesson(2).intNum = 7 : JUGYO(2).CRLT(0).intL = 9
+        ReNumLesson()
+        Teach(1).intNum = 9 : Teach(2).intNum = 7 : JUGYO(2).CRLT(0).intT = 9
+        ReNumTeach()
+        Assert.Equal({1, 1, 1, 1}, {JUGYO(2).CRLT(0).intC, JUGYO(2).CRLT(0).intR, JUGYO(2).CRLT(0).intL, JUGYO(2).CRLT(0).intT})
+        'コマ表に古い番号 9 が残る選択授業
+        gintSJyugyo = 2 : Sentaku(1).intNum = 9 : Sentaku(2).intNum = 7
+        InClass2020(1).DDHH(3)(1).IntNumZero = 1
+        InClass2020(1).DDHH(3)(1).IntNKJH_AR(1) = New tblNKJH With {.intNum = 9, .intKnum = 1, .intJnum = 1, .intHOPT = 30}
+        RenumberSelectedSubjects(gintSJyugyo)
+        Assert.Equal({1, 2}, {Sentaku(1).intNum, Sentaku(2).intNum})
+    End Sub
+
+    <Fact>
     Public Sub CheckLogsMissingTeacherAndClearsUnfixed()
         Build()
         fmLOG.Instance.Text1.Text = ""
