@@ -15,9 +15,10 @@ Partial Module MainAndSub
         Dim now_pos_RoomNo As Integer = 1
         Dim i As Integer, j As Integer, k As Integer
 
-        ' TT is read here as a teacher key before the loop overwrites it, and vRoomNo is read with
-        ' this value.
+        ' TT, CC and RR are read here as keys before the loop overwrites them, and vRoomNo is read
+        ' with the teacher key.
         Dim ii As Integer = TT
+        Dim iC As Integer = CC, iR As Integer = RR
         For i = (inTCR).IntNumZero To 1 Step -1
 
             ' An intHOPT of 29 or more marks a selective-subject entry that points into Sentaku.
@@ -70,7 +71,7 @@ Partial Module MainAndSub
                                 If iCTN IsNot Nothing Then subiCTNINC(CC, iCTN)
                                 ' In mode 1, only the class whose teacher equals the incoming TT
                                 ' is returned. Every listed class is still pushed onto iCTN.
-                                If TT = Sentaku(SS).CRLT(k).intT Then
+                                If ii = Sentaku(SS).CRLT(k).intT Then
                                     j = CC
                                 End If
                             Case 2
@@ -82,7 +83,7 @@ Partial Module MainAndSub
                                 If iCTN IsNot Nothing Then subiCTNINC(TT, iCTN)
                                 ' In mode 3, the teacher is returned only for the row whose class
                                 ' equals the incoming CC.
-                                If CC = Sentaku(SS).CRLT(k).intC Then
+                                If iC = Sentaku(SS).CRLT(k).intC Then
                                     j = TT
                                 End If
                             Case 4
@@ -92,7 +93,7 @@ Partial Module MainAndSub
                                 JJ = 0
                                 If iCTN IsNot Nothing Then subiCTNINC(TT, iCTN)
                                 ' In mode 4, the match is on the room RR instead of the class.
-                                If RR = Sentaku(SS).CRLT(k).intR Then
+                                If iR = Sentaku(SS).CRLT(k).intR Then
                                     j = TT
                                 End If
                         End Select

@@ -195,6 +195,11 @@ Public Class RoutineTests
         Assert.Equal(4, subiCTNSet(cell, Nothing, 3, c, r, ll, t, jj, ss))
         r = 7 '行2 はコマ1に加わらない
         Assert.Equal(0, subiCTNSet(cell, Nothing, 4, c, r, ll, t, jj, ss))
+        '後ろの普通の授業が先に読まれても、選択の行は入ってきた先生・クラス・教室で探す
+        cell.IntNumZero = 2 : cell.IntNKJH_AR(2) = New tblNKJH With {.intNum = 1}
+        Dim rooms(2, 9) As Integer
+        Dim q = Function(m%, c0%, r0%, t0%) subiCTNSet(cell, rooms, m, c0, r0, ll, t0, jj, ss)
+        Assert.Equal({2, 4, 4}, {q(1, 0, 0, 4), q(3, 2, 0, 0), q(4, 0, 5, 0)})
         For Each v In {7, 3, 5, 0, 7} : subiCTNINC(v, l) : Next
         Assert.Equal({7, 5, 3, 1, 2, 0}, l.Skip(1).Take(6).ToArray)
         Assert.Equal({1, 6, 0}, {intLLgetin(1, 0, 1, 1, 1, 1), intLLgetin(1, 30, 2, 1, 4, 4), intLLgetin(1, 30, 1, 1, 2, 7)})
