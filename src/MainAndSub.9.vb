@@ -230,7 +230,7 @@ Partial Module MainAndSub
                     If j < 32 Then
                         j = j + 1
                     End If
-                    gstrColor(j) = Lesson(i).strZoku2
+                    gstrColor(j) = Trim(Lesson(i).strZoku2)
                     Lesson(i).lngColor = glngColorTBL(j)
                 End If
             End If
@@ -275,7 +275,7 @@ Partial Module MainAndSub
                     If j < 32 Then
                         j = j + 1
                     End If
-                    gstrColor(j) = Teach(i).strZoku2
+                    gstrColor(j) = Trim(Teach(i).strZoku2)
                     Teach(i).lngColor = glngColorTBL(j)
                 End If
             End If

@@ -174,12 +174,12 @@ Public Class RoutineTests
         Room(1).strZoku1 = "ほか"
         subColCRset()
         Assert.Equal({P(2), glngNENColor(16), P(1)}, {Class_Renamed(3).lngColor, Room(1).lngColor, Room(2).lngColor})
-        Lesson(1).strZoku2 = "文" : Lesson(2).strZoku2 = "理" : Lesson(3).strZoku2 = "文" : Lesson(4).strName = "体"
+        Lesson(1).strZoku2 = "文 " : Lesson(2).strZoku2 = "理" : Lesson(3).strZoku2 = "文 " : Lesson(4).strName = "体"
         subColLset()
         Assert.Equal({P(1), P(2), P(1), P(3)}, {Lesson(1).lngColor, Lesson(2).lngColor, Lesson(3).lngColor, Lesson(4).lngColor})
-        Teach(1).strName = "佐" : Teach(2).strZoku2 = "国"
+        Teach(1).strName = "佐" : Teach(2).strZoku2 = "国 " : Teach(3).strZoku2 = " 国"
         subColTset()
-        Assert.Equal({P(2), P(1)}, {Teach(1).lngColor, Teach(2).lngColor})
+        Assert.Equal({P(2), P(1), P(1)}, {Teach(1).lngColor, Teach(2).lngColor, Teach(3).lngColor})
     End Sub
 
     <Fact>
