@@ -284,10 +284,6 @@ Partial Module MainAndSub
                         '   --- 読みこ失敗。(ダイアログの時は修復方法を使用)
                         gintModeFLG = 0
                         subMenuSET()
-                        ' A failed load returns from Main here, so subGetReg, the edition menu
-                        ' setup, showing the main window and the start form are all skipped on
-                        ' this path.
-                        Exit Sub
 
                     End If
                 Else
@@ -297,12 +293,14 @@ Partial Module MainAndSub
                         Mid(gstrDataFileName, Len(gstrDataFileName), 1) = "e"
                         mdi2020.Instance.Text = "イデアのＡＩ時間割 2024 Pro 体験版　" & gstrDataFileName
                         MsgBox("このデータを新たに保存する際には、新しいファイル形式で保存されます。", MsgBoxStyle.OkOnly, "確認")
+                    Else
+                        gstrDESTPATH = ""
                     End If
                     ' This is set whether or not the older-format read succeeded.
                     gintUpdateFlg = 1
                 End If
-                ' The old-format branch never clears gstrDESTPATH, so SetREPandTena runs whatever
-                ' subGetiddFILE returned.
+                ' A failed read of either format clears gstrDESTPATH, so SetREPandTena runs only
+                ' after a successful one.
                 If gstrDESTPATH = "" Then
                     gstrDataFileName = ""
                 Else
@@ -399,7 +397,7 @@ kasoTo:
             Application.Run(mdi2020.Instance)
 
         Catch ex As Exception
-
+            MsgBox("起動中にエラーが発生しました。" & vbCrLf & ex.Message, vbCritical, "エラーメッセージ")
         End Try
 
     End Sub
