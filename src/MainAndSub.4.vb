@@ -641,8 +641,10 @@ Partial Module MainAndSub
         ' The icon is stretched to the default cursor size before the bitmap is turned into a
         ' cursor handle.
         g.DrawImage(CURico.ToBitmap, 0, 0, Cursors.Default.Size.Width, Cursors.Default.Size.Height)
+        g.Dispose()
         'Bitmapをカーソルに設定する
         CurBring = New Cursor(bmpBring.GetHicon())
+        bmpBring.Dispose()
 
     End Sub
 End Module
