@@ -42,7 +42,8 @@ Partial Module MainAndSub
                 End If
                 ' Slot z is copied out above before it is overwritten here. With z ascending, slot
                 ' z + j is still unmodified when read. Only slots of group Jn or later move down
-                ' by j, and the later groups are numbered one lower.
+                ' by j, and their group numbers drop by j with them, as a group is numbered by
+                ' the intKnum of its first slot.
                 If Jn <= JUGYO(JJ).intNKJH(z).intJnum Then
                     ' Reads stop at index 32; a slot whose source would lie beyond that is cleared
                     ' instead.
@@ -50,7 +51,7 @@ Partial Module MainAndSub
                         JUGYO(JJ).intDnum(z) = JUGYO(JJ).intDnum(z + j)
                         JUGYO(JJ).intHnum(z) = JUGYO(JJ).intHnum(z + j)
                         JUGYO(JJ).intNKJH(z).intHOPT = JUGYO(JJ).intNKJH(z + j).intHOPT
-                        JUGYO(JJ).intNKJH(z).intJnum = JUGYO(JJ).intNKJH(z + j).intJnum - 1
+                        JUGYO(JJ).intNKJH(z).intJnum = JUGYO(JJ).intNKJH(z + j).intJnum - j
                     Else
                         JUGYO(JJ).intDnum(z) = 0
                         JUGYO(JJ).intHnum(z) = 0

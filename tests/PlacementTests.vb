@@ -214,7 +214,6 @@ Public Class PlacementTests
     <Fact>
     Public Sub SplitMovesRunToNewLesson()
         Build()
-        JUGYO(1).intNKJH(3).intJnum = 2
         Dim jj = 2, jn = 1
         Assert.Equal(1, fJSplit(jj, jn))
         Assert.Equal({2, 3}, {jj, gintJyugyo})
