@@ -9,23 +9,23 @@ Partial Module MainAndSub
             Case 1
                 Array.Resize(AIgogo.NOKORI, AIgogo.NOKORI(0).intNum + 1)
                 Array.Sort(AIgogo.NOKORI, Function(left As AIgogo.tblNOKORI, right As AIgogo.tblNOKORI) If(left.intC = right.intC,
-                    CShort(left.intL - right.intL),
-                    CShort(left.intC - right.intC)))
+                    left.intL - right.intL,
+                    left.intC - right.intC))
             Case 2
                 Array.Resize(AIgogo.NOKORI, AIgogo.NOKORI(0).intNum + 1)
                 Array.Sort(AIgogo.NOKORI, Function(left As AIgogo.tblNOKORI, right As AIgogo.tblNOKORI) If(left.intR = right.intR,
-                    CShort(left.intT - right.intT),
-                    CShort(left.intR - right.intR)))
+                    left.intT - right.intT,
+                    left.intR - right.intR))
             Case 3
                 Array.Resize(AIgogo.NOKORI, AIgogo.NOKORI(0).intNum + 1)
                 Array.Sort(AIgogo.NOKORI, Function(left As AIgogo.tblNOKORI, right As AIgogo.tblNOKORI) If(left.intL = right.intL,
-                    CShort(left.intC - right.intC),
-                    CShort(left.intL - right.intL)))
+                    left.intC - right.intC,
+                    left.intL - right.intL))
             Case 4
                 Array.Resize(AIgogo.NOKORI, AIgogo.NOKORI(0).intNum + 1)
                 Array.Sort(AIgogo.NOKORI, Function(left As AIgogo.tblNOKORI, right As AIgogo.tblNOKORI) If(left.intT = right.intT,
-                    CShort(left.intC - right.intC),
-                    CShort(left.intT - right.intT)))
+                    left.intC - right.intC,
+                    left.intT - right.intT))
         End Select
     End Sub
     Public Sub SETAllJUGYOSub()

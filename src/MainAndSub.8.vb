@@ -53,7 +53,7 @@ Partial Module MainAndSub
                                 ' A number inside TranTBL is mapped. A larger number is set to 0
                                 ' and is then removed by the packing.
                                 If InClass2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum <= UBound(TranTBL) Then
-                                    InClass2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = CInt(TranTBL(InClass2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum))
+                                    InClass2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = TranTBL(InClass2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum)
                                 Else
                                     InClass2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = 0
                                 End If
@@ -86,7 +86,7 @@ Partial Module MainAndSub
                         For k = 1 To intMAX
                             If InRoom2020(i).DDHH(m)(j).IntNKJH_AR(k).intHOPT < 29 Then
                                 If InRoom2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum <= UBound(TranTBL) Then
-                                    InRoom2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = CInt(TranTBL(InRoom2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum))
+                                    InRoom2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = TranTBL(InRoom2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum)
                                 Else
                                     InRoom2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = 0
                                 End If
@@ -114,7 +114,7 @@ Partial Module MainAndSub
                         For k = 1 To intMAX
                             If InLesson2020(i).DDHH(m)(j).IntNKJH_AR(k).intHOPT < 29 Then
                                 If InLesson2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum <= UBound(TranTBL) Then
-                                    InLesson2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = CInt(TranTBL(InLesson2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum))
+                                    InLesson2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = TranTBL(InLesson2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum)
                                 Else
                                     InLesson2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = 0
                                 End If
@@ -142,7 +142,7 @@ Partial Module MainAndSub
                         For k = 1 To intMAX
                             If InTeach2020(i).DDHH(m)(j).IntNKJH_AR(k).intHOPT < 29 Then
                                 If InTeach2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum <= UBound(TranTBL) Then
-                                    InTeach2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = CInt(TranTBL(InTeach2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum))
+                                    InTeach2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = TranTBL(InTeach2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum)
                                 Else
                                     InTeach2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = 0
                                 End If
@@ -206,7 +206,7 @@ Partial Module MainAndSub
                             ' the lookup. Every old number here must therefore be an index inside
                             ' TranTBL.
                             If InClass2020(i).DDHH(m)(j).IntNKJH_AR(k).intHOPT > 29 Then
-                                InClass2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = CInt(TranTBL(InClass2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum))
+                                InClass2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = TranTBL(InClass2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum)
                             End If
                             If InClass2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum > 0 Then
                                 wkAry(0) = wkAry(0) - (wkAry(0) < 10)
@@ -230,7 +230,7 @@ Partial Module MainAndSub
                         intMAX = InRoom2020(i).DDHH(m)(j).IntNumZero
                         For k = 1 To intMAX
                             If InRoom2020(i).DDHH(m)(j).IntNKJH_AR(k).intHOPT > 29 Then
-                                InRoom2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = CInt(TranTBL(InRoom2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum))
+                                InRoom2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = TranTBL(InRoom2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum)
                             End If
                             If InRoom2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum > 0 Then
                                 wkAry(0) = wkAry(0) - (wkAry(0) < 10)
@@ -254,7 +254,7 @@ Partial Module MainAndSub
                         intMAX = InLesson2020(i).DDHH(m)(j).IntNumZero
                         For k = 1 To intMAX
                             If InLesson2020(i).DDHH(m)(j).IntNKJH_AR(k).intHOPT > 29 Then
-                                InLesson2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = CInt(TranTBL(InLesson2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum))
+                                InLesson2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = TranTBL(InLesson2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum)
                             End If
                             If InLesson2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum > 0 Then
                                 wkAry(0) = wkAry(0) - (wkAry(0) < 10)
@@ -278,7 +278,7 @@ Partial Module MainAndSub
                         intMAX = InTeach2020(i).DDHH(m)(j).IntNumZero
                         For k = 1 To intMAX
                             If InTeach2020(i).DDHH(m)(j).IntNKJH_AR(k).intHOPT > 29 Then
-                                InTeach2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = CInt(TranTBL(InTeach2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum))
+                                InTeach2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum = TranTBL(InTeach2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum)
                             End If
                             If InTeach2020(i).DDHH(m)(j).IntNKJH_AR(k).intNum > 0 Then
                                 wkAry(0) = wkAry(0) - (wkAry(0) < 10)
