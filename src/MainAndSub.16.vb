@@ -58,14 +58,14 @@ Partial Module MainAndSub
             End If
         End If
 
-        If gintDay > 14 Then
+        If gintDay > gintDayMAX Then
             ' Resize keeps existing entries; size gintDay + 1 makes index gintDay valid.
             Array.Resize(gstrDay, gintDay + 1)                      '"日" & strDayHeader
             Array.Resize(gstrPrintDATE, gintDay + 1)           'ver21.2.4
             Array.Resize(gstrCSVDATE, gintDay + 1)             'ver21.2.4
         End If
 
-        If gintHour > 16 Then
+        If gintHour > gintHourMAX Then
             Array.Resize(gstrHour, gintHour + 1)                    '"コマ"
         End If
 
