@@ -1,17 +1,17 @@
 Option Strict Off
 Option Explicit On
 Partial Module MainAndSub
-    Private CloseGuardFlag As Boolean
-    Private ReloadGuardFlag As Boolean
+    Private PaintAllBusyFlag As Boolean
+    Private EnableAllBusyFlag As Boolean
 
     Public Sub sfrmPaintALLnMe(ByRef Meform As System.Windows.Forms.Form, Optional ByVal nobring As Boolean = False)
 
         ' This stops re-entry while the other children are being refreshed, in case FrmTHREAD
         ' leads back here.
-        If CloseGuardFlag = True Then Exit Sub
+        If PaintAllBusyFlag = True Then Exit Sub
 
         On Error GoTo 0
-        CloseGuardFlag = True
+        PaintAllBusyFlag = True
 
 
         sJSSETALL(True)
@@ -22,14 +22,14 @@ Partial Module MainAndSub
                 FrmTHREAD(frm)
             End If
         Next
-        CloseGuardFlag = False
+        PaintAllBusyFlag = False
         If nobring = False Then Meform.BringToFront()
 
     End Sub
 
     Public Sub sfrmEnableALLnMe(ByRef Meform As System.Windows.Forms.Form, ByRef BTorF As Boolean)
-        If ReloadGuardFlag = True Then Exit Sub
-        ReloadGuardFlag = True
+        If EnableAllBusyFlag = True Then Exit Sub
+        EnableAllBusyFlag = True
 
         For Each frm As Form In mdi2020.Instance.MdiChildren
             ' Forms sharing Meform's Name keep their current Enabled state.
@@ -39,7 +39,7 @@ Partial Module MainAndSub
         Next
         Meform.BringToFront()
 
-        ReloadGuardFlag = False
+        EnableAllBusyFlag = False
 
     End Sub
 

@@ -424,7 +424,7 @@ Partial Module MainAndSub
     End Function
 
     Public Function fstrCCOpt(ByRef CC As Integer) As Object
-        Dim strclasses As String
+        Dim strTannin As String
         Dim strCCZokusei As String
         Dim strCCGakkou As String
 
@@ -432,13 +432,13 @@ Partial Module MainAndSub
         ' An out-of-range index gives an empty string. The result is always a String.
         If CC <= 0 Or CC > gintClass Then Exit Function
 
-        strclasses = ""
+        strTannin = ""
         strCCZokusei = ""
         strCCGakkou = ""
         ' VB compares Nothing as equal to "", so unset fields are skipped before Trim is reached.
         ' The test uses the untrimmed value, so text made only of blanks still adds a line.
         If Class_Renamed(CC).strZoku3 <> "" Then
-            strclasses = "担任 " & Trim(Class_Renamed(CC).strZoku3)
+            strTannin = "担任 " & Trim(Class_Renamed(CC).strZoku3)
         End If
         If Class_Renamed(CC).strsCHOOL <> "" Then
             If strCCZokusei <> "" Then strCCZokusei = strCCZokusei & vbCrLf
@@ -455,30 +455,30 @@ Partial Module MainAndSub
         ' The attribute lines get a leading break only when any exist, so they follow the homeroom
         ' line.
         If strCCZokusei <> "" Then strCCZokusei = vbCrLf & strCCZokusei
-        If strclasses = "" Then
+        If strTannin = "" Then
             fstrCCOpt = "ｸﾗｽ:" & Trim(Class_Renamed(CC).strName) & vbCrLf & "担任設定なし" & strCCZokusei
         Else
-            fstrCCOpt = "ｸﾗｽ:" & Trim(Class_Renamed(CC).strName) & vbCrLf & strclasses & strCCZokusei
+            fstrCCOpt = "ｸﾗｽ:" & Trim(Class_Renamed(CC).strName) & vbCrLf & strTannin & strCCZokusei
         End If
 
     End Function
 
     Public Function fstrRROpt(ByRef RR As Integer) As Object
-        Dim strName As String
+        Dim strLEN As String
 
         fstrRROpt = ""
         If RR <= 0 Or RR > gintRoom Then Exit Function
 
-        strName = ""
+        strLEN = ""
         ' Capacity is shown whenever it differs from 1, including 0. E.g. intLEN 2 gives
         ' "教室:<name>、同時収容数 2".
         If Room(RR).intLEN <> 1 Then
-            strName = strName & "同時収容数 " & Trim(Room(RR).intLEN)
+            strLEN = strLEN & "同時収容数 " & Trim(Room(RR).intLEN)
         End If
-        If strName = "" Then
+        If strLEN = "" Then
             fstrRROpt = "教室:" & Trim(Room(RR).strName)
         Else
-            fstrRROpt = "教室:" & Trim(Room(RR).strName) & "、" & strName
+            fstrRROpt = "教室:" & Trim(Room(RR).strName) & "、" & strLEN
         End If
     End Function
     Public Function fstrTTOpt(ByRef TT As Integer) As Object

@@ -99,7 +99,7 @@ Partial Module MainAndSub
     '//
     '// ****************************************************************
     Sub RegSort(ByVal Index As Short)
-        Dim Countcount As Integer
+        Dim intRecentCount As Integer
         Dim i As Integer
         Dim bfrStr As String
 
@@ -111,22 +111,22 @@ Partial Module MainAndSub
             Next
         Else
             DeleteSetting("solvaNexT", "Recent", CStr(Index))
-            Countcount = GetSetting("solvaNexT", "Recent", "Num", "")
-            If Index < Countcount Then
-                For i = Index + 1 To Countcount
+            intRecentCount = GetSetting("solvaNexT", "Recent", "Num", "")
+            If Index < intRecentCount Then
+                For i = Index + 1 To intRecentCount
                     bfrStr = GetSetting("solvaNexT", "Recent", CStr(i), "")
                     SaveSetting("solvaNexT", "Recent", CStr(i - 1), bfrStr)
                 Next
             End If
             ' When Index is the last slot, it was already deleted above.
-            If Countcount <> 1 And Index <> Countcount Then
-                DeleteSetting("solvaNexT", "Recent", CStr(Countcount))
+            If intRecentCount <> 1 And Index <> intRecentCount Then
+                DeleteSetting("solvaNexT", "Recent", CStr(intRecentCount))
             End If
 
-            SaveSetting("solvaNexT", "Recent", "Num", CStr(Countcount - 1))
+            SaveSetting("solvaNexT", "Recent", "Num", CStr(intRecentCount - 1))
             ' As many menu items are removed as were inserted before, so the rebuild below does
             ' not stack duplicates.
-            For i = 1 To Countcount
+            For i = 1 To intRecentCount
                 mdi2020.Instance.menuFile.DropDownItems.RemoveAt(11)
             Next
         End If

@@ -5,7 +5,7 @@ Partial Module MainAndSub
     ''' placement with intHOPT below 29 in the class, room, lesson and teacher grids to the new
     ''' numbers, and packs the surviving entries of each cell to the front.
     ''' </summary>
-    Public Sub RenumberClassSubjects()
+    Public Sub ReNumJyugyo()
         Dim i, j, m, k As Integer
         Dim wkAry(20) As Integer
         Dim intDAME As Integer
@@ -172,10 +172,10 @@ Partial Module MainAndSub
         Call sJSSETALL(True)
     End Sub
     ''' <summary>
-    ''' Same pass as RenumberClassSubjects, but for Sentaku and for grid entries with intHOPT above
+    ''' Same pass as ReNumJyugyo, but for Sentaku and for grid entries with intHOPT above
     ''' 29. The table is built from the count passed in BintSjyugyo.
     ''' </summary>
-    Public Sub RenumberSelectedSubjects(ByRef BintSjyugyo As Integer)
+    Public Sub ReNumSentaku(ByRef BintSjyugyo As Integer)
         Dim i, j, m, k As Integer
         Dim wkAry(20) As Integer
         Dim intDAME As Integer

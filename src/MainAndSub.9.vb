@@ -17,7 +17,7 @@ Partial Module MainAndSub
 
         ' TT, CC and RR are read here as keys before the loop overwrites them, and vRoomNo is read
         ' with the teacher key.
-        Dim ii As Integer = TT
+        Dim iT As Integer = TT
         Dim iC As Integer = CC, iR As Integer = RR
         For i = (inTCR).IntNumZero To 1 Step -1
 
@@ -51,7 +51,7 @@ Partial Module MainAndSub
                         If iCTN IsNot Nothing Then subiCTNINC(TT, iCTN)
                         j = TT
 
-                        now_pos_RoomNo = vRoomNo(2, ii)
+                        now_pos_RoomNo = vRoomNo(2, iT)
                 End Select
 
             Else '選択科目クラスT
@@ -71,7 +71,7 @@ Partial Module MainAndSub
                                 If iCTN IsNot Nothing Then subiCTNINC(CC, iCTN)
                                 ' In mode 1, only the class whose teacher equals the incoming TT
                                 ' is returned. Every listed class is still pushed onto iCTN.
-                                If ii = Sentaku(SS).CRLT(k).intT Then
+                                If iT = Sentaku(SS).CRLT(k).intT Then
                                     j = CC
                                 End If
                             Case 2

@@ -90,8 +90,8 @@ Partial Module MainAndSub
         Try
             '   授業時間数のカウント関数
 
-            Dim intCHecked As Integer
-            Dim intDAY As Integer, intHOUR As Integer, index2 As Integer
+            Dim intTeach As Integer
+            Dim intDAY As Integer, intHOUR As Integer, intKind As Integer
 
 
             ' ReDim comes before the guard so the table is reset to zeros even when there is
@@ -102,38 +102,38 @@ Partial Module MainAndSub
             If gintTeach <= 0 Or gintDay <= 0 Or gintHour <= 0 Then Exit Sub
 
 
-            For intCHecked = 1 To gintTeach '#### gintteach 訂正 200325
+            For intTeach = 1 To gintTeach '#### gintteach 訂正 200325
 
                 For intDAY = 1 To gintDay
                     For intHOUR = 1 To gintHour
-                        index2 = fintLjikanT(InTeach2020(intCHecked).DDHH(intDAY)(intHOUR), intCHecked)
+                        intKind = fintLjikanT(InTeach2020(intTeach).DDHH(intDAY)(intHOUR), intTeach)
                         ' Code 1 always counts. Codes 2, 3 and 4 count only when gintLCNT and/or
                         ' gintLSPCNT is 0. Other codes count nowhere, so column 0 always equals
                         ' column 1 plus column 2.
-                        Select Case index2
+                        Select Case intKind
                             Case 1
-                                Tjikan(intCHecked, 1) = Tjikan(intCHecked, 1) + 1 '   Jyugyou
-                                Tjikan(intCHecked, 0) = Tjikan(intCHecked, 0) + 1
+                                Tjikan(intTeach, 1) = Tjikan(intTeach, 1) + 1 '   Jyugyou
+                                Tjikan(intTeach, 0) = Tjikan(intTeach, 0) + 1
                             Case 2
                                 If gintLCNT = 0 Then
-                                    Tjikan(intCHecked, 2) = Tjikan(intCHecked, 2) + 1
-                                    Tjikan(intCHecked, 0) = Tjikan(intCHecked, 0) + 1
+                                    Tjikan(intTeach, 2) = Tjikan(intTeach, 2) + 1
+                                    Tjikan(intTeach, 0) = Tjikan(intTeach, 0) + 1
                                 End If
                             Case 3
                                 If gintLSPCNT = 0 Then
-                                    Tjikan(intCHecked, 1) = Tjikan(intCHecked, 1) + 1
-                                    Tjikan(intCHecked, 0) = Tjikan(intCHecked, 0) + 1
+                                    Tjikan(intTeach, 1) = Tjikan(intTeach, 1) + 1
+                                    Tjikan(intTeach, 0) = Tjikan(intTeach, 0) + 1
                                 End If
                             Case 4
                                 If gintLCNT = 0 And gintLSPCNT = 0 Then
-                                    Tjikan(intCHecked, 2) = Tjikan(intCHecked, 2) + 1
-                                    Tjikan(intCHecked, 0) = Tjikan(intCHecked, 0) + 1
+                                    Tjikan(intTeach, 2) = Tjikan(intTeach, 2) + 1
+                                    Tjikan(intTeach, 0) = Tjikan(intTeach, 0) + 1
                                 End If
                         End Select
                     Next intHOUR
                 Next intDAY
 
-            Next intCHecked
+            Next intTeach
         Catch ex As Exception
 
         End Try

@@ -135,11 +135,11 @@ Public Class PlacementTests
         Assert.Equal({-2, 2, 1}, {gintOPTKam(1, 1), gintOPTKam(2, 1), gintOPTKam(3, 1)})
         Assert.Equal(3, E(InLesson2020(2).DDHH(4)(2))(0))
         JUGYO(3).intNum = 9
-        RenumberClassSubjects()
+        ReNumJyugyo()
         Assert.Equal(3, JUGYO(3).intNum)
         Assert.Equal({3, 1, 1, 10}, E(InClass2020(1).DDHH(4)(2)))
         Sentaku(1).intNum = 6
-        RenumberSelectedSubjects(gintSJyugyo)
+        ReNumSentaku(gintSJyugyo)
         Assert.Equal(1, Sentaku(1).intNum)
         Assert.Equal({1, 1, 1, 30}, E(InClass2020(2).DDHH(3)(1)))
     End Sub
@@ -162,7 +162,7 @@ Public Class PlacementTests
         gintSJyugyo = 2 : Sentaku(1).intNum = 9 : Sentaku(2).intNum = 7
         InClass2020(1).DDHH(3)(1).IntNumZero = 1
         InClass2020(1).DDHH(3)(1).IntNKJH_AR(1) = New tblNKJH With {.intNum = 9, .intKnum = 1, .intJnum = 1, .intHOPT = 30}
-        RenumberSelectedSubjects(gintSJyugyo)
+        ReNumSentaku(gintSJyugyo)
         Assert.Equal({1, 2}, {Sentaku(1).intNum, Sentaku(2).intNum})
     End Sub
 

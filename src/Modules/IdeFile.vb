@@ -93,7 +93,7 @@ Module IdeFile
 
     '---------------------------------------------------------------- 読む
     '次の行をタブで分ける。strKey があれば先頭がそれでなければならない
-    Private Function fF(ByVal L() As String, ByRef p As Integer, Optional ByVal strKey As String = "") As String()
+    Private Function fGetFields(ByVal L() As String, ByRef p As Integer, Optional ByVal strKey As String = "") As String()
         Dim f() As String = L(p).Split(CChar(vbTab))
         p = p + 1
         If strKey = "" Then Return f
@@ -138,10 +138,10 @@ Module IdeFile
 
     Private Sub sGetOPT(ByVal L() As String, ByRef p As Integer, ByVal strKey As String, ByRef tbl(,) As Integer, ByRef intMAX As Integer)
         Dim f() As String
-        intMAX = CInt(fF(L, p, strKey)(0))
+        intMAX = CInt(fGetFields(L, p, strKey)(0))
         ReDim tbl(3, intMAX)
         For i As Integer = 1 To intMAX
-            f = fF(L, p)
+            f = fGetFields(L, p)
             tbl(1, i) = CInt(f(0)) : tbl(2, i) = CInt(f(1)) : tbl(3, i) = CInt(f(2))
         Next i
     End Sub
@@ -155,9 +155,9 @@ Module IdeFile
         Try
             L = File.ReadAllLines(strPath, System.Text.Encoding.UTF8)
             If L.Length = 0 OrElse L(0) <> IDE_HEAD Then Throw New InvalidDataException(strPath)
-            GintFileState = CInt(fF(L, p, "STATE")(0))
-            f = fF(L, p, "DAY")
-            f2 = fF(L, p, "HOUR")
+            GintFileState = CInt(fGetFields(L, p, "STATE")(0))
+            f = fGetFields(L, p, "DAY")
+            f2 = fGetFields(L, p, "HOUR")
             gintDay = CInt(f(0))
             gintHour = CInt(f2(0))
             InitDayAndHour()
@@ -167,30 +167,30 @@ Module IdeFile
             For i = 1 To gintHour
                 gstrHour(i) = f2(i)
             Next i
-            gintKihon = fstriNMExpand(fF(L, p, "KIHON")(0))
+            gintKihon = fstriNMExpand(fGetFields(L, p, "KIHON")(0))
 
-            gintClass = CInt(fF(L, p, "CLASS")(0))
+            gintClass = CInt(fGetFields(L, p, "CLASS")(0))
             ReDim Class_Renamed(gintClass) : InitTbClass(Class_Renamed)
             For i = 1 To gintClass
-                Class_Renamed(i) = fGetClass(fF(L, p))
+                Class_Renamed(i) = fGetClass(fGetFields(L, p))
             Next i
-            gintRoom = CInt(fF(L, p, "ROOM")(0))
+            gintRoom = CInt(fGetFields(L, p, "ROOM")(0))
             ReDim Room(gintRoom) : InitTbClass(Room)
             For i = 1 To gintRoom
-                Room(i) = fGetClass(fF(L, p))
+                Room(i) = fGetClass(fGetFields(L, p))
             Next i
-            gintLesson = CInt(fF(L, p, "LESSON")(0))
+            gintLesson = CInt(fGetFields(L, p, "LESSON")(0))
             ReDim Lesson(gintLesson) : InitTbLesson(Lesson)
             For i = 1 To gintLesson
-                f = fF(L, p)
+                f = fGetFields(L, p)
                 Lesson(i).strName = f(0) : Lesson(i).strName1 = f(1) : Lesson(i).strName2 = f(2)
                 Lesson(i).intNum = CInt(f(3)) : Lesson(i).intRoom = CInt(f(4)) : Lesson(i).lngColor = CInt(f(5))
                 Lesson(i).strZoku2 = f(6) : Lesson(i).int2PDay = CInt(f(7))
             Next i
-            gintTeach = CInt(fF(L, p, "TEACH")(0))
+            gintTeach = CInt(fGetFields(L, p, "TEACH")(0))
             ReDim Teach(gintTeach) : InitTbTeach(Teach)
             For i = 1 To gintTeach
-                f = fF(L, p)
+                f = fGetFields(L, p)
                 With Teach(i)
                     .strName = f(0) : .strName1 = f(1) : .strName2 = f(2)
                     .intNum = CInt(f(3)) : .intRoom = CInt(f(4)) : .intLEN = CInt(f(5)) : .lngColor = CInt(f(6))
@@ -200,17 +200,17 @@ Module IdeFile
                     .optONAJ = CInt(f(19)) : .optTCLSRen = CInt(f(20)) : .optSameGakunen = CInt(f(21)) : .optSameSchool = CInt(f(22))
                 End With
             Next i
-            gintJyugyo = CInt(fF(L, p, "JUGYO")(0))
+            gintJyugyo = CInt(fGetFields(L, p, "JUGYO")(0))
             ReDim JUGYO(gintJyugyo + 1) : InitTbJYUGYO(JUGYO)
             For i = 1 To gintJyugyo
-                JUGYO(i) = fGetJyugyo(fF(L, p))
+                JUGYO(i) = fGetJyugyo(fGetFields(L, p))
             Next i
-            gintSJyugyo = CInt(fF(L, p, "SENTAKU")(0))
+            gintSJyugyo = CInt(fGetFields(L, p, "SENTAKU")(0))
             ReDim Sentaku(gintSJyugyo + 1) : InitTbGOUDO(Sentaku)
             For i = 1 To gintSJyugyo
-                Sentaku(i) = fGetJyugyo(fF(L, p))
+                Sentaku(i) = fGetJyugyo(fGetFields(L, p))
                 For r = 1 To Sentaku(i).intCRLTMAX
-                    f = fF(L, p)
+                    f = fGetFields(L, p)
                     Sentaku(i).CRLT(r) = fGetCRLT(f(0))
                     Sentaku(i).CRLT(r).jFlg = f(1).ToCharArray
                 Next r
