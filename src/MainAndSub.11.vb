@@ -177,10 +177,8 @@ LOOP_J:     Continue For
         Next i
     End Sub
     Public Function Find_frmTenav3(ByVal findbyindex As Integer, ByVal findbytblv() As TENAOSI.TenaTBL) As Integer
-        Dim tblwk() As TENAOSI.TenaTBL
         Try
-            tblwk = findbytblv
-            If tblwk Is Nothing OrElse tblwk.Length = 0 Then Return 0
+            If findbytblv Is Nothing OrElse findbytblv.Length = 0 Then Return 0
             If mdi2020.Instance.MdiChildren Is Nothing = False Then
                 For Each frmc As Form In mdi2020.Instance.MdiChildren
                     If frmc.Name = "frmTenav3" Then
@@ -188,8 +186,8 @@ LOOP_J:     Continue For
                         Dim booltblsame As Boolean = False
                         ' The tables match when they have equal length and every element here is
                         ' found in the form's table. Order is ignored.
-                        If tblwk IsNot Nothing AndAlso newfrmc.Tenav3tblVI IsNot Nothing AndAlso tblwk.Length = newfrmc.Tenav3tblVI.Length Then
-                            booltblsame = Array.TrueForAll(tblwk, Function(x) newfrmc.Tenav3tblVI.Contains(x))
+                        If findbytblv IsNot Nothing AndAlso newfrmc.Tenav3tblVI IsNot Nothing AndAlso findbytblv.Length = newfrmc.Tenav3tblVI.Length Then
+                            booltblsame = Array.TrueForAll(findbytblv, Function(x) newfrmc.Tenav3tblVI.Contains(x))
                         End If
                         ' Returns 1 for a matching positive index and 2 when both indexes are 0.
                         ' It returns 0 for an empty table, no match, or any exception.

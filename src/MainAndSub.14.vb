@@ -503,13 +503,11 @@ Partial Module MainAndSub
             stTOpt = stTOpt & Trim(Teach(TT).strZoku5)
         End If
 
-        ' Trim makes the number a string, and the comparison converts it back, so this is a
-        ' numeric test.
-        If Trim(Teach(TT).optRENZOK) > 0 Then
+        If Teach(TT).optRENZOK > 0 Then
             If stTOpt <> "" Then stTOpt = stTOpt & "、"
             stTOpt = stTOpt & "連続可"
         End If
-        If Trim(Teach(TT).opt1JKN) = 1 Then
+        If Teach(TT).opt1JKN = 1 Then
             If stTOpt <> "" Then stTOpt = stTOpt & "、"
             stTOpt = stTOpt & "休憩不要"
         End If

@@ -66,7 +66,6 @@ Partial Module MainAndSub
 		' Children are disabled first so they take no input while the closing runs; each is enabled
 		' again just before it is closed, as a disabled form ignores Close.
 		Array.ForEach(Of Form)(mdi2020.Instance.MdiChildren, Sub(Aform) Aform.Enabled = False)
-		Dim cnt As Integer
 ' Closing a form changes Application.OpenForms during the For Each, so the scan starts again after
 ' every close. Only visible forms are closed; hidden ones stay and are counted.
 Please_Again:
@@ -83,8 +82,7 @@ Please_Again:
 		Next
 
 		ForceCloseAll = False
-		cnt = Application.OpenForms.Count - 1
-		subUNLoadAll = cnt
+		subUNLoadAll = Application.OpenForms.Count - 1
 	End Function
 
 	Public Function subUNLoadAllWithOutAI() As Integer

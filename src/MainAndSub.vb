@@ -199,7 +199,7 @@ Partial Module MainAndSub
 
         '   ---- CLICK marks in ARRAY --- 画像の登録
         For i = 0 To 63
-            ResourceGetFileName = String.Concat("New_Mark_" & i.ToString)
+            ResourceGetFileName = "New_Mark_" & i.ToString
             ClsO(i) = CType(My.Resources.ResourceManager.GetObject(ResourceGetFileName), Bitmap)
         Next
 
@@ -207,10 +207,10 @@ Partial Module MainAndSub
         For i = 0 To 7
             ' Resource names are 1-based while the array slots are 0-based, so slot 0 holds
             ' i2000m1.
-            ResourceGetFileName = String.Concat("i2000m" & (i + 1).ToString())
+            ResourceGetFileName = "i2000m" & (i + 1).ToString()
             SinG(i) = CType(My.Resources.ResourceManager.GetObject(ResourceGetFileName), Bitmap)
 
-            ResourceGetFileName = String.Concat("i2000n" & (i + 1).ToString())
+            ResourceGetFileName = "i2000n" & (i + 1).ToString()
             SinK(i) = CType(My.Resources.ResourceManager.GetObject(ResourceGetFileName), Bitmap)
 
         Next
