@@ -193,7 +193,7 @@ Partial Module MainAndSub
         Next i
 
 
-        ' Restores normal error handling for the caller.
+        ' Turns the Resume Next handling off again.
         On Error GoTo 0
 
     End Sub

@@ -269,7 +269,7 @@ Partial Module MainAndSub
     End Sub
     ''' <summary>
     ''' Compares two lessons by the sorted distinct teachers, subjects, classes or rooms (SFlg 1 to
-    ''' 4). Returns 1 when s1 should come after s2, otherwise 0, including for equal lists.
+    ''' 4). Returns 1 when s1 should come after s2, otherwise 0. Equal lists are ordered by intNum.
     ''' </summary>
     Public Function funSComp(ByRef s1 As TblAllJYUGYO, ByRef s2 As TblAllJYUGYO, ByRef SFlg As Integer) As Integer
         Dim z As Integer
@@ -559,8 +559,8 @@ Partial Module MainAndSub
         If stTOpt = "" Then
             fstrTTOpt = "先生:" & Trim(Teach(TT).strName)
         Else
-            ' E.g. strZoku6 "国語", optRENZOK 1 and optMAX 5 give "先生:<name>", "国語、連続可" and "上限
-            ' 5時間/日" on three lines.
+            ' E.g. strZoku6 "国語", optRENZOK 1 and optMAX 5 give "先生:<name>", "国語、連続可", "上限
+            ' 5時間/日" and "昼休みで区切る" (optRENBRK 0) on four lines.
             fstrTTOpt = "先生:" & Trim(Teach(TT).strName) & vbCrLf & stTOpt
         End If
     End Function

@@ -49,7 +49,7 @@ Partial Module MainAndSub
         If gintDay > 16 OrElse gintHour > 16 Then
             If gintDay > gintHour Then
                 gintobiNum = Nothing
-                ' ReDim discards the old table and makes it square on the larger count, e.g. 20
+                ' ReDim discards the old table and sizes both dimensions on the larger count, e.g. 20
                 ' days and 8 periods gives (20, 21).
                 ReDim gintobiNum(gintDay, gintDay + 1)
             Else

@@ -268,7 +268,7 @@ Please_Again:
 				End If
 				mdi2020.Instance.menuSettei.Enabled = True
 				mdi2020.Instance.menuITIRAN0.Enabled = True
-				' These items are only ever switched on here. With fewer than 5 users they keep
+				' In this routine these items are switched on only here. With fewer than 5 users they keep
 				' their earlier state, and modes 0, 1 and 3 always turn them off.
 				If gintUsers >= 5 Then mdi2020.Instance.menuShiteiITIRAN.Enabled = True
 				If gintUsers >= 5 Then mdi2020.Instance.menuShiteiNo1.Enabled = True
@@ -308,7 +308,7 @@ Please_Again:
 	''' <summary>
 	''' Layout: each row of two-digit values ends in "-", then "CJ" and row 0 columns 0 to 16 again.
 	''' With gintDay=1 and gintHour=2 that is 7 + 7 + 36 = 50 characters. Values must be 0 to 99:
-	''' 100 or -1 take three characters and shift everything fesstriNMExpand reads after them. iNM
+	''' 100 or -1 take three characters and shift everything fstriNMExpand reads after them. iNM
 	''' needs at least 17 columns.
 	''' </summary>
 	Public Function fstriNMComp(ByRef InTBL As NameTable) As String

@@ -684,8 +684,8 @@ Partial Module MainAndSub
             End Select
 
             ' Runs after every case, including a cancel, the codes with no body and values not
-            ' listed, and always reads the Open dialog's FileName. This is why every save case
-            ' copies the chosen name back into CmnDialogOpen.FileName before it returns.
+            ' listed, and always reads the Open dialog's FileName. This is why most save cases
+            ' copy the chosen name back into CmnDialogOpen.FileName (codes 11 and -12 do not).
             SeparatePathAndFile(mdi2020.Instance.CmnDialogOpen.FileName, Define.gstrGetPath, Define.gstrGetFile)
 
         Catch ex As Exception

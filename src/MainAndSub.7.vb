@@ -116,7 +116,7 @@ Partial Module MainAndSub
                 For k = 1 To NumKOMA
                     ' A period is counted only when intKnum equals intJnum. For lessons it is
                     ' unplaced when intDnum is 0; for selective lessons it is unplaced when
-                    ' intHnum is 0 and the entry has at least one slot.
+                    ' intHnum is 0 and the entry has at least one row (intCRLTMAX > 0).
                     If (JUGYO(i).intNKJH(k).intKnum = JUGYO(i).intNKJH(k).intJnum) Then
                         gintKOMA = gintKOMA + 1
                         If JUGYO(i).intDnum(k) = 0 Then

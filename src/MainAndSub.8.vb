@@ -47,7 +47,7 @@ Partial Module MainAndSub
                         intMAX = InClass2020(i).DDHH(m)(j).IntNumZero
                         For k = 1 To intMAX
                             ' Only entries with intHOPT below 29 are remapped here. Entries with
-                            ' intHOPT above 29 are remapped by RenumberSelectedSubjects, and
+                            ' intHOPT above 29 are remapped by ReNumSentaku, and
                             ' intHOPT equal to 29 is left alone by both.
                             If InClass2020(i).DDHH(m)(j).IntNKJH_AR(k).intHOPT < 29 Then
                                 ' A number inside TranTBL is mapped. A larger number is set to 0

@@ -35,7 +35,7 @@ Partial Public Class frmTenall2
         Next d
     End Sub
 
-    'クラスごとの曜日×時限の表に、置いた授業の科目名を書く
+    'クラスごとの曜日×時限の表に、置いた授業の科目名 (選択授業はその名前) を書く
     Public Sub frmTenall2_Paint(ByVal sender As Object)
         Dim n As Integer, d As Integer, h As Integer, k As Integer, r As Integer, c As Integer
         Dim s As String
