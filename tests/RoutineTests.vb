@@ -158,7 +158,7 @@ Public Class RoutineTests
         Assert.Equal(11, Class_Renamed(17).intRoom)
     End Sub
 
-    Private Function P(ByVal i As Integer) As Integer
+    Private Function TblColour(ByVal i As Integer) As Integer
         Return glngColorTBL(i)
     End Function
 
@@ -167,19 +167,19 @@ Public Class RoutineTests
         Build()
         Class_Renamed(1).strZoku1 = "中１年" : Class_Renamed(2).strName = "A1" : Class_Renamed(3).strName = "B1"
         subColCset()
-        Assert.Equal({glngNENColor(7), P(1), P(2)}, {Class_Renamed(1).lngColor, Class_Renamed(2).lngColor, Class_Renamed(3).lngColor})
+        Assert.Equal({glngNENColor(7), TblColour(1), TblColour(2)}, {Class_Renamed(1).lngColor, Class_Renamed(2).lngColor, Class_Renamed(3).lngColor})
         Room(1).strName = "A" : Room(2).strName = "A" : Room(3).strName = "B" : Room(4).strName = "A"
         subColRset()
-        Assert.Equal({P(1), P(1), P(2), P(3)}, {Room(1).lngColor, Room(2).lngColor, Room(3).lngColor, Room(4).lngColor})
+        Assert.Equal({TblColour(1), TblColour(1), TblColour(2), TblColour(3)}, {Room(1).lngColor, Room(2).lngColor, Room(3).lngColor, Room(4).lngColor})
         Room(1).strZoku1 = "ほか"
         subColCRset()
-        Assert.Equal({P(2), glngNENColor(16), P(1)}, {Class_Renamed(3).lngColor, Room(1).lngColor, Room(2).lngColor})
+        Assert.Equal({TblColour(2), glngNENColor(16), TblColour(1)}, {Class_Renamed(3).lngColor, Room(1).lngColor, Room(2).lngColor})
         Lesson(1).strZoku2 = "文 " : Lesson(2).strZoku2 = "理" : Lesson(3).strZoku2 = "文 " : Lesson(4).strName = "体"
         subColLset()
-        Assert.Equal({P(1), P(2), P(1), P(3)}, {Lesson(1).lngColor, Lesson(2).lngColor, Lesson(3).lngColor, Lesson(4).lngColor})
+        Assert.Equal({TblColour(1), TblColour(2), TblColour(1), TblColour(3)}, {Lesson(1).lngColor, Lesson(2).lngColor, Lesson(3).lngColor, Lesson(4).lngColor})
         Teach(1).strName = "佐" : Teach(2).strZoku2 = "国 " : Teach(3).strZoku2 = " 国"
         subColTset()
-        Assert.Equal({P(2), P(1), P(1)}, {Teach(1).lngColor, Teach(2).lngColor, Teach(3).lngColor})
+        Assert.Equal({TblColour(2), TblColour(1), TblColour(1)}, {Teach(1).lngColor, Teach(2).lngColor, Teach(3).lngColor})
     End Sub
 
     <Fact>
@@ -206,7 +206,7 @@ Public Class RoutineTests
         Assert.Equal({1, 3, 0}, {intCCgetin(1, 29, 1, 1, 0, 0), intCCgetin(1, 30, 2, 1, 3, 8), intCCgetin(1, 30, 1, 1, 1, 2)})
     End Sub
 
-    Private Function L(ByVal o As Object) As String
+    Private Function OneLine(ByVal o As Object) As String
         Return CStr(o).Replace(vbCrLf, "|")
     End Function
 
@@ -218,13 +218,13 @@ Public Class RoutineTests
         Dim names As New List(Of String)
         For Each gintSSName In {1, 2, 0} : names.Add(fstrSSName(1, 2, 4, 0, 0)) : Next
         Assert.Equal({"数学A", "国、数", "選択"}, names)
-        Assert.Equal("ｸﾗｽ:|担任設定なし", L(fstrCCOpt(1)))
+        Assert.Equal("ｸﾗｽ:|担任設定なし", OneLine(fstrCCOpt(1)))
         Class_Renamed(1).strZoku3 = "山田" : Class_Renamed(1).strsCHOOL = "　中" : Class_Renamed(1).intSpecialP = 1
-        Assert.Equal("ｸﾗｽ:|担任 山田|学校区分 中|休暇設定用クラス", L(fstrCCOpt(1)))
+        Assert.Equal("ｸﾗｽ:|担任 山田|学校区分 中|休暇設定用クラス", OneLine(fstrCCOpt(1)))
         Room(2).strName = "R" : Room(2).intLEN = 2
         Assert.Equal({"", "教室:R、同時収容数 2"}, {CStr(fstrCCOpt(4)), CStr(fstrRROpt(2))})
         Teach(1).strZoku6 = "国語" : Teach(1).optRENZOK = 1 : Teach(1).optMAX = 5
-        Assert.Equal("先生:|国語、連続可|上限 5時間/日|昼休みで区切る", L(fstrTTOpt(1)))
+        Assert.Equal("先生:|国語、連続可|上限 5時間/日|昼休みで区切る", OneLine(fstrTTOpt(1)))
     End Sub
 
     Private Function Rows(ByVal num As Integer, ParamArray t() As Integer) As TblAllJYUGYO
