@@ -56,9 +56,6 @@ Partial Module MainAndSub
                     ReDim Preserve InClass2020(gintClass)
                     InClass2020(gintClass).Initialize()
 
-                    ReDim Preserve InClass2020(gintClass)
-                    InClass2020(gintClass).Initialize()
-
                     ReDim Preserve Class_Renamed(gintClass)
                     Class_Renamed(gintClass).Initialize()
 
@@ -91,8 +88,6 @@ Partial Module MainAndSub
                         ReDim Preserve Room(gintRoom)
                         Room(gintRoom).Initialize()
 
-                        ReDim Preserve InRoom2020(gintRoom)
-                        InRoom2020(gintRoom).Initialize()
                         ReDim Preserve InRoom2020(gintRoom)
                         InRoom2020(gintRoom).Initialize()
 
@@ -139,9 +134,6 @@ Partial Module MainAndSub
                     ReDim Preserve InClass2020(gintClass)
                     InClass2020(gintClass).Initialize()
 
-                    ReDim Preserve InClass2020(gintClass)
-                    InClass2020(gintClass).Initialize()
-
                     ReDim Preserve Class_Renamed(gintClass)
                     Class_Renamed(gintClass).Initialize()
 
@@ -166,8 +158,6 @@ Partial Module MainAndSub
                         ReDim Preserve Room(gintRoom)
                         Room(gintRoom).Initialize()
 
-                        ReDim Preserve InRoom2020(gintRoom)
-                        InRoom2020(gintRoom).Initialize()
                         ReDim Preserve InRoom2020(gintRoom)
                         InRoom2020(gintRoom).Initialize()
 

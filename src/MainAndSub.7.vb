@@ -149,7 +149,6 @@ Partial Module MainAndSub
         mdi2020.Instance.popCPASTE.Enabled = True
         popClass = Class_Renamed(popCINDEX).Clones
         popInClass = InClass2020(popCINDEX).Clones
-        popInClass = InClass2020(popCINDEX).Clones
 
         mdi2020.Instance.popCCUT.Enabled = True
         mdi2020.Instance.popCINS.Text = "挿入"
@@ -232,7 +231,6 @@ Partial Module MainAndSub
 
                 ItteModosi.sItteC(i - 1)
                 Class_Renamed(i - 1) = Class_Renamed(i).Clones
-                InClass2020(i - 1) = InClass2020(i).Clones
                 InClass2020(i - 1) = InClass2020(i).Clones
             Next i
             ItteModosi.sItteC(gintClass)
